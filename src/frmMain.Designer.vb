@@ -20,7 +20,6 @@ Partial Class frmMain
         'colSetting
         '
         Me.colSetting.HeaderText = "Setting"
-        Me.colSetting.ReadOnly = True
         '
         'colValue
         '

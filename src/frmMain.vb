@@ -8,7 +8,7 @@ Public Class frmMain
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         Dim vals As New Hashtable
         For Each row As DataGridViewRow In dgvSettings.Rows
-            vals(row.Cells(0).Value) = Convert.ToString(row.Cells(1).Value)
+            vals(row.Cells(0).Value) = row.Cells(1).Value
         Next
         MassSave(vals)
     End Sub
