@@ -10,6 +10,7 @@ Module modBlockShell
     ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, _
     ByVal dwProcessId As Integer) As IntPtr
     Private Declare Sub Sleep Lib "Kernel32" (ByVal dwMilliseconds As Integer)
+    Private Declare Function CloseHandle Lib "Kernel32" (ByVal hObject As IntPtr) As Integer
     Private Const STILL_ACTIVE As Integer = 259
     Private Const PROCESS_QUERY_INFORMATION As Integer = 1024
 
@@ -25,5 +26,6 @@ Module modBlockShell
             ' Lets the form repaint and handle input while waiting, polling every 50 ms.
             Application.DoEvents()
         Loop While lCode = STILL_ACTIVE
+        CloseHandle(lhProc)
     End Sub
 End Module

@@ -1,4 +1,4 @@
-/* Stand-in for the five kernel32 calls that ModINI.vb and ModBlockShell.vb declare, for Mono on Linux.
+/* Stand-in for the six kernel32 calls that ModINI.vb and ModBlockShell.vb declare, for Mono on Linux.
    Mono hands their strings over as UTF-8 and reads the returned buffer back as UTF-8. */
 #include <ctype.h>
 #include <errno.h>
@@ -124,6 +124,12 @@ int GetExitCodeProcess(intptr_t process, int *code)
     else
         *code = !kill(process, 0) || errno == EPERM ? 259 : 0;
     return 1;
+}
+
+/* A process id holds nothing to release. */
+int CloseHandle(intptr_t handle)
+{
+    return handle > 0;
 }
 
 void Sleep(int milliseconds)
